@@ -78,10 +78,11 @@ Public Class GenerateTests
 
     <Fact>
     Public Sub AutosaveAndRestorasWalkTheSameArraysInTheSameOrder()
+        Dim saves = Saved()
         Dim restored = DatBlocks(Functions(Brain())("restoras"), "(\w+)\[j\]\[i\]=dat\[k\];")
-        Assert.Equal(106, Saved().Count)
-        Assert.Equal(Saved(), restored)
-        Assert.Equal(887296, Saved().Sum(Function(x) CInt(x.Split(" "c)(1))))
+        Assert.Equal(106, saves.Count)
+        Assert.Equal(saves, restored)
+        Assert.Equal(887296, saves.Sum(Function(x) CInt(x.Split(" "c)(1))))
     End Sub
 
     <Fact>
@@ -171,7 +172,6 @@ Public Class GenerateTests
         Dim assc = f("memscan8")
         Assert.Contains("if((i+0)>=16384 && (i+0)<32768){", assc)
         Assert.Contains("n0=((i+0)-16384)/4; pm=((i+0)-16384)/64; om=IOFBIHI1[1][n0];", assc)
-        Assert.Contains("k=IHI2PROJ[j][n2];", assc)
         Assert.Matches("k=IHI2PROJ\[j\]\[n2\];\s*if\(k!=pm\)\{asaomi=32768\+\(k\*64\)\+om;", assc)
         Assert.Matches("k=OUTDPROJ\[j\]\[n2\];\s*if\(k!=pm\)\{asaomi=49152\+\(k\*64\)\+om;", f("memscan7"))
         Assert.Matches("k=IOFBIN_D\[j\]\[n0\];\s*if\(k!=pm\)\{ioaomi=\(k\*256\)\+om;", assc)
