@@ -43,7 +43,7 @@ Partial Public Class braintyper : Inherits System.Windows.Forms.Form
 
         ' These are file scope, so their values persist between calls of memscanSTIM; only the
         ' ones set in the INIT lines are reset each call.
-        PrintLine(2, "long gran,i,j,iaoltemp,n,levi,Ns,rasm,ioaomi,asaomi,m,s,q,n0,n2,n3,nSrce,erts,reglev;")
+        PrintLine(2, "long gran,i,j,iaoltemp,n,levi,Ns,rasm,ioaomi,asaomi,m,s,q,n0,n2,n3,nSrce,erts,reglev,rsTry;")
         PrintLine(2, "long fires0,fires1,fires2,fires3,INs0,INs1,INs2,INs3,Ns0,Ns1,Ns2,Ns3,Nr,g177;")
         ' These are unsigned char, so gui values above 255 stored into them wrap modulo 256; this
         ' is the conversion the warning line in the header refers to.
@@ -293,13 +293,18 @@ Partial Public Class braintyper : Inherits System.Windows.Forms.Form
         PrintLine(2, "        {")
         ' C++ labels have function scope, so each copied block needs its own numbered rsLoop/rsEnd
         ' pair; a new copy must take new numbers.
+        PrintLine(2, "            rsTry=0; //draws for this stim")
         PrintLine(2, "rsLoop0:")
+        ' Every draw counts; after 4*rsOfst draws, four a neuron of the slice, the stim is dropped and m
+        ' moves on, so a slice whose neurons are all tired, active or of a class that is off (with
+        ' gui[265]=1 every slice is one n0) can't keep the loop drawing forever.
+        PrintLine(2, "            if(++rsTry>4*rsOfst){m=m+rsOfst;continue;} //no free N found in slice; skip it")
         ' q is a random offset inside the current slice of rsOfst neurons, and m moves one slice
         ' per stim so no two stims of a level share a slice. With gui[265]=64: dvsr=512,
         ' rand()/512 stays under 64 when RAND_MAX is 32767, and j=1024/64 gives 16 stims on IN_A.
         PrintLine(2, "            q=(rand()/dvsr)+(rand()/gran);")
         ' q%4 picks the neuron class (n0..n3) inside each group of 4; a class whose flag is 0 is
-        ' never stimmed, the draw is just repeated.
+        ' never stimmed, the draw is just repeated within the count above.
         PrintLine(2, "            if(gui[266]==0){if(q%4==0){goto rsLoop0;}} //n0's no fire rnd")
         PrintLine(2, "            if(gui[267]==0){if(q%4==1){goto rsLoop0;}} //n1's no fire rnd")
         PrintLine(2, "            if(gui[268]==0){if(q%4==2){goto rsLoop0;}} //n2's no fire rnd")
@@ -319,7 +324,9 @@ Partial Public Class braintyper : Inherits System.Windows.Forms.Form
         PrintLine(2, "        m=0;")
         PrintLine(2, "        for(i=0;i<j;i++) //stims/lvl", TAB(75), "//rndStim OUTA")
         PrintLine(2, "        {")
+        PrintLine(2, "            rsTry=0; //draws for this stim")
         PrintLine(2, "rsLoop1:")
+        PrintLine(2, "            if(++rsTry>4*rsOfst){m=m+rsOfst;continue;} //no free N found in slice; skip it")
         PrintLine(2, "            q=(rand()/dvsr)+(rand()/gran);")
         PrintLine(2, "            if(gui[266]==0){if(q%4==0){goto rsLoop1;}} //n0's no fire rnd")
         PrintLine(2, "            if(gui[267]==0){if(q%4==1){goto rsLoop1;}} //n1's no fire rnd")
@@ -340,7 +347,9 @@ Partial Public Class braintyper : Inherits System.Windows.Forms.Form
         PrintLine(2, "        m=0;")
         PrintLine(2, "        for(i=0;i<j;i++) //stims/lvl", TAB(75), "//rndStim IN_B")
         PrintLine(2, "        {")
+        PrintLine(2, "            rsTry=0; //draws for this stim")
         PrintLine(2, "rsLoop2:")
+        PrintLine(2, "            if(++rsTry>4*rsOfst){m=m+rsOfst;continue;} //no free N found in slice; skip it")
         PrintLine(2, "            q=(rand()/dvsr)+(rand()/gran);")
         PrintLine(2, "            if(gui[266]==0){if(q%4==0){goto rsLoop2;}} //n0's no fire rnd")
         PrintLine(2, "            if(gui[267]==0){if(q%4==1){goto rsLoop2;}} //n1's no fire rnd")
@@ -359,7 +368,9 @@ Partial Public Class braintyper : Inherits System.Windows.Forms.Form
         PrintLine(2, "        m=0;")
         PrintLine(2, "        for(i=0;i<j;i++) //stims/lvl", TAB(75), "//rndStim OUTB")
         PrintLine(2, "        {")
+        PrintLine(2, "            rsTry=0; //draws for this stim")
         PrintLine(2, "rsLoop3:")
+        PrintLine(2, "            if(++rsTry>4*rsOfst){m=m+rsOfst;continue;} //no free N found in slice; skip it")
         PrintLine(2, "            q=(rand()/dvsr)+(rand()/gran);")
         PrintLine(2, "            if(gui[266]==0){if(q%4==0){goto rsLoop3;}} //n0's no fire rnd")
         PrintLine(2, "            if(gui[267]==0){if(q%4==1){goto rsLoop3;}} //n1's no fire rnd")
@@ -380,7 +391,9 @@ Partial Public Class braintyper : Inherits System.Windows.Forms.Form
         PrintLine(2, "        m=0;")
         PrintLine(2, "        for(i=0;i<j;i++) //stims/lvl", TAB(75), "//rndStim IN_C")
         PrintLine(2, "        {")
+        PrintLine(2, "            rsTry=0; //draws for this stim")
         PrintLine(2, "rsLoop4:")
+        PrintLine(2, "            if(++rsTry>4*rsOfst){m=m+rsOfst;continue;} //no free N found in slice; skip it")
         PrintLine(2, "            q=(rand()/dvsr)+(rand()/gran);")
         PrintLine(2, "            if(gui[266]==0){if(q%4==0){goto rsLoop4;}} //n0's no fire rnd")
         PrintLine(2, "            if(gui[267]==0){if(q%4==1){goto rsLoop4;}} //n1's no fire rnd")
@@ -399,7 +412,9 @@ Partial Public Class braintyper : Inherits System.Windows.Forms.Form
         PrintLine(2, "        m=0;")
         PrintLine(2, "        for(i=0;i<j;i++) //stims/lvl", TAB(75), "//rndStim OUTC")
         PrintLine(2, "        {")
+        PrintLine(2, "            rsTry=0; //draws for this stim")
         PrintLine(2, "rsLoop5:")
+        PrintLine(2, "            if(++rsTry>4*rsOfst){m=m+rsOfst;continue;} //no free N found in slice; skip it")
         PrintLine(2, "            q=(rand()/dvsr)+(rand()/gran);")
         PrintLine(2, "            if(gui[266]==0){if(q%4==0){goto rsLoop5;}} //n0's no fire rnd")
         PrintLine(2, "            if(gui[267]==0){if(q%4==1){goto rsLoop5;}} //n1's no fire rnd")
@@ -420,7 +435,9 @@ Partial Public Class braintyper : Inherits System.Windows.Forms.Form
         PrintLine(2, "        m=0;")
         PrintLine(2, "        for(i=0;i<j;i++) //stims/lvl", TAB(75), "//rndStim IN_D")
         PrintLine(2, "        {")
+        PrintLine(2, "            rsTry=0; //draws for this stim")
         PrintLine(2, "rsLoop6:")
+        PrintLine(2, "            if(++rsTry>4*rsOfst){m=m+rsOfst;continue;} //no free N found in slice; skip it")
         PrintLine(2, "            q=(rand()/dvsr)+(rand()/gran);")
         PrintLine(2, "            if(gui[266]==0){if(q%4==0){goto rsLoop6;}} //n0's no fire rnd")
         PrintLine(2, "            if(gui[267]==0){if(q%4==1){goto rsLoop6;}} //n1's no fire rnd")
@@ -439,7 +456,9 @@ Partial Public Class braintyper : Inherits System.Windows.Forms.Form
         PrintLine(2, "        m=0;")
         PrintLine(2, "        for(i=0;i<j;i++) //stims/lvl", TAB(75), "//rndStim OUTD")
         PrintLine(2, "        {")
+        PrintLine(2, "            rsTry=0; //draws for this stim")
         PrintLine(2, "rsLoop7:")
+        PrintLine(2, "            if(++rsTry>4*rsOfst){m=m+rsOfst;continue;} //no free N found in slice; skip it")
         PrintLine(2, "            q=(rand()/dvsr)+(rand()/gran);")
         PrintLine(2, "            if(gui[266]==0){if(q%4==0){goto rsLoop7;}} //n0's no fire rnd")
         PrintLine(2, "            if(gui[267]==0){if(q%4==1){goto rsLoop7;}} //n1's no fire rnd")
@@ -460,7 +479,9 @@ Partial Public Class braintyper : Inherits System.Windows.Forms.Form
         PrintLine(2, "        m=0;")
         PrintLine(2, "        for(i=0;i<j;i++) //stims/lvl", TAB(75), "//rndStim ASSC")
         PrintLine(2, "        {")
+        PrintLine(2, "            rsTry=0; //draws for this stim")
         PrintLine(2, "rsLoop8:")
+        PrintLine(2, "            if(++rsTry>4*rsOfst){m=m+rsOfst;continue;} //no free N found in slice; skip it")
         PrintLine(2, "            q=(rand()/dvsr)+(rand()/gran);")
         PrintLine(2, "            if(gui[266]==0){if(q%4==0){goto rsLoop8;}} //n0's no fire rnd")
         PrintLine(2, "            if(gui[267]==0){if(q%4==1){goto rsLoop8;}} //n1's no fire rnd")

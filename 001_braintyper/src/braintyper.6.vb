@@ -178,22 +178,14 @@ PrintLine(2)
 
 ' Inside the 35 mod 64 guard opened just above, the middle ranges feed back onto the outer ones.
 ' 16384 to 32767 moves down by 16384 onto IHI1, and 32768 to 49151 moves up by 16384 onto OHI1.
-' The guard is closed by the last brace written in this block.
+' The outer ranges' own links down to IN_D and OUTD are written once, above. The guard is closed
+' by the last brace written in this block.
 PrintLine(2, "        if(((i+" & i & ")>16383) && ((i+" & i & ")<32768)){")
 
 PrintLine(2, "        if(ASSC[0][i+" & i & "-16384]+g238<256)", TAB(75), "//AOM IHI2 ASSC DN")
 PrintLine(2, "        {ASSC[0][i+" & i & "-16384]=ASSC[0][i+" & i & "-16384]+g238;}")
 PrintLine(2, "        else {ASSC[0][i+" & i & "-16384]=255;}")
 PrintLine(2, "                                          }")
-
-PrintLine(2, "        if((i+" & i & ")<16384){")
-
-'IHI1  3/64 -> 35/64
-PrintLine(2, "        if(IN_D[0][((i+" & i & "-35)*4)+131]+g238<256)", TAB(75), "//AOM IHI1 ASSC DN")
-PrintLine(2, "        {IN_D[0][((i+" & i & "-35)*4)+131]=IN_D[0][((i+" & i & "-35)*4)+131]+g238;}")
-PrintLine(2, "        else {IN_D[0][((i+" & i & "-35)*4)+131]=255;}")
-PrintLine(2, "                       }")
-'^IHI1  3/64 -> 35/64
 
 PrintLine(2)
 PrintLine(2, "        if(((i+" & i & ")>32767) && ((i+" & i & ")<49152)){")
@@ -203,17 +195,10 @@ PrintLine(2, "        {ASSC[0][i+" & i & "+16384]=ASSC[0][i+" & i & "+16384]+g23
 PrintLine(2, "        else {ASSC[0][i+" & i & "+16384]=255;}")
 PrintLine(2, "                                          }")
 
-PrintLine(2, "        if((i+" & i & ")>49151){")
-
-'OHI1  3/64 -> 35/64
-PrintLine(2, "        if(OUTD[0][((i+" & i & "-49187)*4)+131]+g238<256)", TAB(75), "//AOM OHI1 ASSC DN")
-PrintLine(2, "        {OUTD[0][((i+" & i & "-49187)*4)+131]=OUTD[0][((i+" & i & "-49187)*4)+131]+g238;}")
-PrintLine(2, "        else {OUTD[0][((i+" & i & "-49187)*4)+131]=255;}")
-PrintLine(2, "                       }")
 PrintLine(2)
 PrintLine(2, "                        }")
 
-PrintLine(2) 'OHI1  3/64 -> 35/64
+PrintLine(2)
 
 End If
 

@@ -112,6 +112,8 @@ Public Class GenerateTests
             Assert.Equal(16, Regex.Matches(scan, "ac\[n\+1\]=\(i\+\d+\)\+levi;").Count)
             Assert.Contains("levi=levi+" & sizes(s) & ";", scan)
             Assert.Contains("count[" & s & "]=0;", scan)
+            ' A random stim gives up on its slice after four draws a neuron, so a full slice can't hang.
+            Assert.Matches("rsTry=0;.*\s*rsLoop" & s & ":\s*if\(\+\+rsTry>4\*rsOfst\)\{m=m\+rsOfst;continue;\}", f("memscanSTIM"))
         Next
     End Sub
 
@@ -175,5 +177,8 @@ Public Class GenerateTests
         Assert.Matches("k=IHI2PROJ\[j\]\[n2\];\s*if\(k!=pm\)\{asaomi=32768\+\(k\*64\)\+om;", assc)
         Assert.Matches("k=OUTDPROJ\[j\]\[n2\];\s*if\(k!=pm\)\{asaomi=49152\+\(k\*64\)\+om;", f("memscan7"))
         Assert.Matches("k=IOFBIN_D\[j\]\[n0\];\s*if\(k!=pm\)\{ioaomi=\(k\*256\)\+om;", assc)
+        ' The 35 mod 64 links of the outer quarters raise their IN_D and OUTD cells once a pass.
+        Assert.Equal(1, Regex.Matches(assc, "=IN_D\[0\]\[\(\(i\+3-35\)\*4\)\+131\]\+g238;").Count)
+        Assert.Equal(1, Regex.Matches(assc, "=OUTD\[0\]\[\(\(i\+3-49187\)\*4\)\+131\]\+g238;").Count)
     End Sub
 End Class
