@@ -1,9 +1,4 @@
-Imports System
-Imports System.Windows.Forms
-Imports System.Math
-
 Partial Public Class braintyper
-    Inherits System.Windows.Forms.Form
 
 	''' <summary>
 	''' Writes saturating-increment statements to file number 2 for the current level and i. Each

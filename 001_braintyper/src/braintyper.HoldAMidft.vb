@@ -1,10 +1,4 @@
-Option Strict Off
-Option Explicit On
-Imports VB = Microsoft.VisualBasic
-Imports System.Runtime.InteropServices
-Imports Microsoft.Win32
 Partial Public Class braintyper
-	Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Writes generated C to file number 2, which must already be open. At most one block writes

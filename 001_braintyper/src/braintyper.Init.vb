@@ -1,4 +1,4 @@
-Partial Public Class braintyper : Inherits System.Windows.Forms.Form
+Partial Public Class braintyper
 
     ''' <summary>
     ''' Writes one C for-loop over all a neurons to file number 2, which must already be open. level

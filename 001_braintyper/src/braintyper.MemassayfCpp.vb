@@ -1,8 +1,4 @@
-Option Strict Off
-Option Explicit On
-Imports VB = Microsoft.VisualBasic
 Partial Public Class braintyper
-	Inherits System.Windows.Forms.Form
 	
 	''' <summary>
 	''' Writes memassayf.cpp holding memassay0 to memassay11. Each function fills ac with a count

@@ -1,9 +1,4 @@
-Imports System.IO
-Imports System.Runtime.InteropServices
-Imports system.threading
-Imports system.Reflection
-
-Partial Public Class braintyper : Inherits System.Windows.Forms.Form
+Partial Public Class braintyper
 
     ''' <summary>
     ''' Writes memscanf.cpp in one pass: header notes, globals, the exported memscanSTIM, then one

@@ -1,4 +1,4 @@
-Partial Public Class braintyper : Inherits System.Windows.Forms.Form
+Partial Public Class braintyper
 
     ''' <summary>
     ''' Writes the exported memscan&lt;srce&gt; for one level to file number 2, which must already be

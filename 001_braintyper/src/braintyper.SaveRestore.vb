@@ -1,11 +1,4 @@
-Option Strict Off
-Option Explicit On
-Imports VB = Microsoft.VisualBasic
-Imports Microsoft.VisualBasic.FileSystem
-Imports System.Drawing.Printing
-Imports System.Math
 Partial Public Class braintyper
-	Inherits System.Windows.Forms.Form
 	''' <summary>
 	''' The generated C never resets k, so restores must run in the same order as saves to read back
 	''' matching values.
