@@ -621,39 +621,39 @@ Partial Public Class braintyper
         For srce = 0 To 8
             For trgt = 0 To 8
                 PrintLine(2, "    for(pm=0;pm<256;pm++) //AOM array INIT: aom index & target offsets; zero/rnd blank OutList")
-                ' In VB, gs(srce)/4 is a Double. CStr writes it without a decimal point only when
+                ' In VB, gs(srce)/4 is a Double. & writes it without a decimal point only when
                 ' gs(srce) is a multiple of 4, and the emitted C needs an integer literal here.
-                PrintLine(2, "    { for(n3=0;n3<" & CStr(gs(srce) / 4) & ";n3++)")
+                PrintLine(2, "    { for(n3=0;n3<" & gs(srce) / 4 & ";n3++)")
                 ' Items separated by commas in PrintLine start at the next print zone, so spaces
                 ' land between the array name and its subscript. C ignores these spaces; pieces
                 ' that must join, like identifiers, are concatenated with &. Row 0 holds pm-8, row
                 ' 1 the offset and rows 2..31 the targets. The column is pm*(gs(srce)/4)+n3, so
                 ' each array needs 64*gs(srce) columns.
-                PrintLine(2, "        { ", levl(srce) & levl(trgt), "[0][(pm*" & CStr(gs(srce) / 4) & ")+n3]=pm-8; //index")
+                PrintLine(2, "        { ", levl(srce) & levl(trgt), "[0][(pm*" & gs(srce) / 4 & ")+n3]=pm-8; //index")
                 ' temp maps source position n3 onto the target grid using C integer division, and
                 ' om=4*temp+3. For example, if gs(trgt) is four times gs(srce), n3=10 gives
                 ' temp=40 and om=163. When gs(trgt) is a multiple of rasm, (k*gs(trgt)+om)%rasm
                 ' equals om%rasm for every k. Without the 4-step shift, every pick in the retry
                 ' loop below would then be rejected and the goto would never exit.
-                PrintLine(2, "          temp=(n3*" & CStr(gs(trgt)) & ")/" & CStr(gs(srce)) & "; om=(4*temp)+3; if(om%rasm==rasm-1){om=om-4;} //avoid all k's hit RAS")
-                PrintLine(2, "          ", levl(srce) & levl(trgt), "[1][(pm*" & CStr(gs(srce) / 4) & ")+n3]=om; //offset")
+                PrintLine(2, "          temp=(n3*" & gs(trgt) & ")/" & gs(srce) & "; om=(4*temp)+3; if(om%rasm==rasm-1){om=om-4;} //avoid all k's hit RAS")
+                PrintLine(2, "          ", levl(srce) & levl(trgt), "[1][(pm*" & gs(srce) / 4 & ")+n3]=om; //offset")
                 PrintLine(2, "          for(j=2;j<32;j++){ //init AOM itsOuts to zero/rnd blank")
                 PrintLine(2, "          if(gui[250]==0)")
                 PrintLine(2, "          {")
                 ' goto labels in C are scoped to the whole function, so each label carries srce
                 ' and trgt to stay unique across all 81 blocks. Both are single digits, so no two
                 ' pairs give the same name.
-                PrintLine(2, "loopaomglobal" & CStr(srce) & CStr(trgt) & ":")
+                PrintLine(2, "loopaomglobal" & srce & trgt & ":")
                 PrintLine(2, "            k=rand()/128; //32767/128=255max; //pseudornd OK for now")
-                PrintLine(2, "            if(((k*" & CStr(gs(trgt)) & ")+om)%rasm==rasm-1){goto loopaomglobal" & CStr(srce) & CStr(trgt) & ";} //AOM no hit RAS Ns")
+                PrintLine(2, "            if(((k*" & gs(trgt) & ")+om)%rasm==rasm-1){goto loopaomglobal" & srce & trgt & ";} //AOM no hit RAS Ns")
                 ' srce==trgt is emitted as a constant test such as 3==3, so self hits are excluded
                 ' only in same-level arrays.
-                PrintLine(2, "            if(" & CStr(srce) & "==" & CStr(trgt) & " && k==pm){goto loopaomglobal" & CStr(srce) & CStr(trgt) & ";} //no hit self")
+                PrintLine(2, "            if(" & srce & "==" & trgt & " && k==pm){goto loopaomglobal" & srce & trgt & ";} //no hit self")
                 ' Rows 2 to j-1 already hold this column's earlier picks, so the 30 picks in rows
                 ' 2..31 end up distinct. The retry only ends while at least 30 of the 256 values
                 ' pass every test.
                 PrintLine(2, "            for(m=2;m<j;m++) //no duplicate hits")
-                PrintLine(2, "              {if(", levl(srce) & levl(trgt), "[m][(pm*" & CStr(gs(srce) / 4) & ")+n3]==k){goto loopaomglobal" & CStr(srce) & CStr(trgt) & ";}}")
+                PrintLine(2, "              {if(", levl(srce) & levl(trgt), "[m][(pm*" & gs(srce) / 4 & ")+n3]==k){goto loopaomglobal" & srce & trgt & ";}}")
                 PrintLine(2, "          }")
                 PrintLine(2, "          else")
                 PrintLine(2, "          {")
@@ -661,7 +661,7 @@ Partial Public Class braintyper
                 ' entries are expected in that mode.
                 PrintLine(2, "              k=pm; //zero init option selected for AOM n3 global (self=zero)")
                 PrintLine(2, "          }")
-                PrintLine(2, "            ", levl(srce) & levl(trgt), "[j][(pm*" & CStr(gs(srce) / 4) & ")+n3]=k; //OK rnd/zero AOM")
+                PrintLine(2, "            ", levl(srce) & levl(trgt), "[j][(pm*" & gs(srce) / 4 & ")+n3]=k; //OK rnd/zero AOM")
                 ' Closes the j, n3 and pm loops opened above, in that order.
                 PrintLine(2, "    }   }                  }")
             Next trgt
@@ -674,24 +674,24 @@ Partial Public Class braintyper
         For srce = 2 To 7
             trgt = srce - 2
             PrintLine(2, "    for(pm=0;pm<256;pm++) //AOM array INIT: aom index & target offsets; zero/rnd blank OutList")
-            PrintLine(2, "    { for(n0=0;n0<" & CStr(gs(srce) / 4) & ";n0++)")
-            PrintLine(2, "        { IOFB" & levl(trgt) & "[0][(pm*" & CStr(gs(srce) / 4) & ")+n0]=pm-8; //index")
-            PrintLine(2, "          temp=(n0*" & CStr(gs(trgt)) & ")/" & CStr(gs(srce)) & "; om=(4*temp)+1; if(om%rasm==rasm-3){om=om-4;} //avoid all k's hit RAS")
-            PrintLine(2, "          IOFB" & levl(trgt) & "[1][(pm*" & CStr(gs(srce) / 4) & ")+n0]=om; //offset")
+            PrintLine(2, "    { for(n0=0;n0<" & gs(srce) / 4 & ";n0++)")
+            PrintLine(2, "        { IOFB" & levl(trgt) & "[0][(pm*" & gs(srce) / 4 & ")+n0]=pm-8; //index")
+            PrintLine(2, "          temp=(n0*" & gs(trgt) & ")/" & gs(srce) & "; om=(4*temp)+1; if(om%rasm==rasm-3){om=om-4;} //avoid all k's hit RAS")
+            PrintLine(2, "          IOFB" & levl(trgt) & "[1][(pm*" & gs(srce) / 4 & ")+n0]=om; //offset")
             PrintLine(2, "          for(j=2;j<32;j++){ //init AOM itsOuts to zero/rnd blank")
             PrintLine(2, "          if(gui[251]==0)")
             PrintLine(2, "          {")
-            PrintLine(2, "loopaomiofb" & CStr(srce) & ":")
+            PrintLine(2, "loopaomiofb" & srce & ":")
             PrintLine(2, "            k=rand()/128; //32767/128=255max; //pseudornd OK for now")
-            PrintLine(2, "            if(((k*" & CStr(gs(trgt)) & ")+om)%rasm==rasm-3){goto loopaomiofb" & CStr(srce) & ";} //AOM no hit RAS Ns")
+            PrintLine(2, "            if(((k*" & gs(trgt) & ")+om)%rasm==rasm-3){goto loopaomiofb" & srce & ";} //AOM no hit RAS Ns")
             PrintLine(2, "            for(m=2;m<j;m++) //no duplicate hits")
-            PrintLine(2, "              {if(IOFB" & levl(trgt) & "[m][(pm*" & CStr(gs(srce) / 4) & ")+n0]==k){goto loopaomiofb" & CStr(srce) & ";}}")
+            PrintLine(2, "              {if(IOFB" & levl(trgt) & "[m][(pm*" & gs(srce) / 4 & ")+n0]==k){goto loopaomiofb" & srce & ";}}")
             PrintLine(2, "          }")
             PrintLine(2, "          else")
             PrintLine(2, "          {")
             PrintLine(2, "              k=pm; //zero init option selected for AOM else (self=zero)")
             PrintLine(2, "          }")
-            PrintLine(2, "            IOFB" & levl(trgt) & "[j][(pm*" & CStr(gs(srce) / 4) & ")+n0]=k; //OK rnd/zero AOM")
+            PrintLine(2, "            IOFB" & levl(trgt) & "[j][(pm*" & gs(srce) / 4 & ")+n0]=k; //OK rnd/zero AOM")
             PrintLine(2, "    }   }                  }")
         Next srce
         ' Sources 18..21 go into 16..19. Labels still carry srce, so they cannot clash with 2..7
@@ -699,24 +699,24 @@ Partial Public Class braintyper
         For srce = 18 To 21
             trgt = srce - 2
             PrintLine(2, "    for(pm=0;pm<256;pm++) //AOM array INIT: aom index & target offsets; zero/rnd blank OutList")
-            PrintLine(2, "    { for(n0=0;n0<" & CStr(gs(srce) / 4) & ";n0++)")
-            PrintLine(2, "        { IOFB" & levl(trgt) & "[0][(pm*" & CStr(gs(srce) / 4) & ")+n0]=pm-8; //index")
-            PrintLine(2, "          temp=(n0*" & CStr(gs(trgt)) & ")/" & CStr(gs(srce)) & "; om=(4*temp)+1; if(om%rasm==rasm-3){om=om-4;} //avoid all k's hit RAS")
-            PrintLine(2, "          IOFB" & levl(trgt) & "[1][(pm*" & CStr(gs(srce) / 4) & ")+n0]=om; //offset")
+            PrintLine(2, "    { for(n0=0;n0<" & gs(srce) / 4 & ";n0++)")
+            PrintLine(2, "        { IOFB" & levl(trgt) & "[0][(pm*" & gs(srce) / 4 & ")+n0]=pm-8; //index")
+            PrintLine(2, "          temp=(n0*" & gs(trgt) & ")/" & gs(srce) & "; om=(4*temp)+1; if(om%rasm==rasm-3){om=om-4;} //avoid all k's hit RAS")
+            PrintLine(2, "          IOFB" & levl(trgt) & "[1][(pm*" & gs(srce) / 4 & ")+n0]=om; //offset")
             PrintLine(2, "          for(j=2;j<32;j++){ //init AOM itsOuts to zero/rnd blank")
             PrintLine(2, "          if(gui[251]==0)")
             PrintLine(2, "          {")
-            PrintLine(2, "loopaomiofb" & CStr(srce) & ":")
+            PrintLine(2, "loopaomiofb" & srce & ":")
             PrintLine(2, "            k=rand()/128; //32767/128=255max; //pseudornd OK for now")
-            PrintLine(2, "            if(((k*" & CStr(gs(trgt)) & ")+om)%rasm==rasm-3){goto loopaomiofb" & CStr(srce) & ";} //AOM no hit RAS Ns")
+            PrintLine(2, "            if(((k*" & gs(trgt) & ")+om)%rasm==rasm-3){goto loopaomiofb" & srce & ";} //AOM no hit RAS Ns")
             PrintLine(2, "            for(m=2;m<j;m++) //no duplicate hits")
-            PrintLine(2, "              {if(IOFB" & levl(trgt) & "[m][(pm*" & CStr(gs(srce) / 4) & ")+n0]==k){goto loopaomiofb" & CStr(srce) & ";}}")
+            PrintLine(2, "              {if(IOFB" & levl(trgt) & "[m][(pm*" & gs(srce) / 4 & ")+n0]==k){goto loopaomiofb" & srce & ";}}")
             PrintLine(2, "          }")
             PrintLine(2, "          else")
             PrintLine(2, "          {")
             PrintLine(2, "              k=pm; //zero init option selected for AOM else (self=zero)")
             PrintLine(2, "          }")
-            PrintLine(2, "            IOFB" & levl(trgt) & "[j][(pm*" & CStr(gs(srce) / 4) & ")+n0]=k; //OK rnd/zero AOM")
+            PrintLine(2, "            IOFB" & levl(trgt) & "[j][(pm*" & gs(srce) / 4 & ")+n0]=k; //OK rnd/zero AOM")
             PrintLine(2, "    }   }                  }")
         Next srce
         PrintLine(2)
@@ -727,23 +727,23 @@ Partial Public Class braintyper
         For srce = 16 To 19 Step 1 '+1 PROJ items: idc in/out prj
             trgt = srce + 2
             PrintLine(2, "    for(pm=0;pm<256;pm++) //AOM array INIT: aom index & target offsets; zero/rnd blank OutList")
-            PrintLine(2, "    { for(n2=0;n2<" & CStr(gs(srce) / 4) & ";n2++)")
-            PrintLine(2, "        { " & levl(srce) & "PROJ[0][(pm*" & CStr(gs(srce) / 4) & ")+n2]=pm-8; //index")
-            PrintLine(2, "          temp=(n2*" & CStr(gs(trgt)) & ")/" & CStr(gs(srce)) & "; om=(4*temp)+0;")
-            PrintLine(2, "          " & levl(srce) & "PROJ[1][(pm*" & CStr(gs(srce) / 4) & ")+n2]=om; //offset")
+            PrintLine(2, "    { for(n2=0;n2<" & gs(srce) / 4 & ";n2++)")
+            PrintLine(2, "        { " & levl(srce) & "PROJ[0][(pm*" & gs(srce) / 4 & ")+n2]=pm-8; //index")
+            PrintLine(2, "          temp=(n2*" & gs(trgt) & ")/" & gs(srce) & "; om=(4*temp)+0;")
+            PrintLine(2, "          " & levl(srce) & "PROJ[1][(pm*" & gs(srce) / 4 & ")+n2]=om; //offset")
             PrintLine(2, "          for(j=2;j<32;j++){ //init AOM itsOuts to zero/rnd blank")
             PrintLine(2, "          if(gui[251]==0)")
             PrintLine(2, "          {")
-            PrintLine(2, "loopaomproj" & CStr(srce) & ":")
+            PrintLine(2, "loopaomproj" & srce & ":")
             PrintLine(2, "            k=rand()/128; //32767/128=255max; //pseudornd OK for now")
             PrintLine(2, "            for(m=2;m<j;m++) //no duplicate hits")
-            PrintLine(2, "              {if(" & levl(srce) & "PROJ[m][(pm*" & CStr(gs(srce) / 4) & ")+n2]==k){goto loopaomproj" & CStr(srce) & ";}}")
+            PrintLine(2, "              {if(" & levl(srce) & "PROJ[m][(pm*" & gs(srce) / 4 & ")+n2]==k){goto loopaomproj" & srce & ";}}")
             PrintLine(2, "          }")
             PrintLine(2, "          else")
             PrintLine(2, "          {")
             PrintLine(2, "              k=pm; //zero init option selected for AOM else (self=zero)")
             PrintLine(2, "          }")
-            PrintLine(2, "            " & levl(srce) & "PROJ[j][(pm*" & CStr(gs(srce) / 4) & ")+n2]=k; //OK rnd/zero AOM")
+            PrintLine(2, "            " & levl(srce) & "PROJ[j][(pm*" & gs(srce) / 4 & ")+n2]=k; //OK rnd/zero AOM")
             PrintLine(2, "    }   }                  }")
         Next srce
         PrintLine(2)
@@ -754,45 +754,45 @@ Partial Public Class braintyper
         ' 16..19 without overlap.
         srce = 20 : trgt = 21
         PrintLine(2, "    for(pm=0;pm<256;pm++) //AOM array INIT: aom index & target offsets; zero/rnd blank OutList")
-        PrintLine(2, "    { for(n2=0;n2<" & CStr(gs(srce) / 4) & ";n2++)")
-        PrintLine(2, "        { " & levl(srce) & "PROJ[0][(pm*" & CStr(gs(srce) / 4) & ")+n2]=pm-8; //index")
-        PrintLine(2, "          temp=(n2*" & CStr(gs(trgt)) & ")/" & CStr(gs(srce)) & "; om=(4*temp)+3; if(om%rasm==rasm-1){om=om-4;} //avoid all k's hit RAS")
-        PrintLine(2, "          " & levl(srce) & "PROJ[1][(pm*" & CStr(gs(srce) / 4) & ")+n2]=om; //offset")
+        PrintLine(2, "    { for(n2=0;n2<" & gs(srce) / 4 & ";n2++)")
+        PrintLine(2, "        { " & levl(srce) & "PROJ[0][(pm*" & gs(srce) / 4 & ")+n2]=pm-8; //index")
+        PrintLine(2, "          temp=(n2*" & gs(trgt) & ")/" & gs(srce) & "; om=(4*temp)+3; if(om%rasm==rasm-1){om=om-4;} //avoid all k's hit RAS")
+        PrintLine(2, "          " & levl(srce) & "PROJ[1][(pm*" & gs(srce) / 4 & ")+n2]=om; //offset")
         PrintLine(2, "          for(j=2;j<32;j++){ //init AOM itsOuts to zero/rnd blank")
         PrintLine(2, "          if(gui[251]==0)")
         PrintLine(2, "          {")
-        PrintLine(2, "loopaomproj" & CStr(srce) & ":")
+        PrintLine(2, "loopaomproj" & srce & ":")
         PrintLine(2, "            k=rand()/128; //32767/128=255max; //pseudornd OK for now")
-        PrintLine(2, "            if(((k*" & CStr(gs(trgt)) & ")+om)%rasm==rasm-1){goto loopaomproj" & CStr(srce) & ";} //AOM no hit RAS Ns")
+        PrintLine(2, "            if(((k*" & gs(trgt) & ")+om)%rasm==rasm-1){goto loopaomproj" & srce & ";} //AOM no hit RAS Ns")
         PrintLine(2, "            for(m=2;m<j;m++) //no duplicate hits")
-        PrintLine(2, "              {if(" & levl(srce) & "PROJ[m][(pm*" & CStr(gs(srce) / 4) & ")+n2]==k){goto loopaomproj" & CStr(srce) & ";}}")
+        PrintLine(2, "              {if(" & levl(srce) & "PROJ[m][(pm*" & gs(srce) / 4 & ")+n2]==k){goto loopaomproj" & srce & ";}}")
         PrintLine(2, "          }")
         PrintLine(2, "          else")
         PrintLine(2, "          {")
         PrintLine(2, "              k=pm; //zero init option selected for AOM else (self=zero)")
         PrintLine(2, "          }")
-        PrintLine(2, "            " & levl(srce) & "PROJ[j][(pm*" & CStr(gs(srce) / 4) & ")+n2]=k; //OK rnd/zero AOM")
+        PrintLine(2, "            " & levl(srce) & "PROJ[j][(pm*" & gs(srce) / 4 & ")+n2]=k; //OK rnd/zero AOM")
         PrintLine(2, "    }   }                  }")
         srce = 21 : trgt = 20
         PrintLine(2, "    for(pm=0;pm<256;pm++) //AOM array INIT: aom index & target offsets; zero/rnd blank OutList")
-        PrintLine(2, "    { for(n2=0;n2<" & CStr(gs(srce) / 4) & ";n2++)")
-        PrintLine(2, "        { " & levl(srce) & "PROJ[0][(pm*" & CStr(gs(srce) / 4) & ")+n2]=pm-8; //index")
-        PrintLine(2, "          temp=(n2*" & CStr(gs(trgt)) & ")/" & CStr(gs(srce)) & "; om=(4*temp)+3; if(om%rasm==rasm-1){om=om-4;} //avoid all k's hit RAS")
-        PrintLine(2, "          " & levl(srce) & "PROJ[1][(pm*" & CStr(gs(srce) / 4) & ")+n2]=om; //offset")
+        PrintLine(2, "    { for(n2=0;n2<" & gs(srce) / 4 & ";n2++)")
+        PrintLine(2, "        { " & levl(srce) & "PROJ[0][(pm*" & gs(srce) / 4 & ")+n2]=pm-8; //index")
+        PrintLine(2, "          temp=(n2*" & gs(trgt) & ")/" & gs(srce) & "; om=(4*temp)+3; if(om%rasm==rasm-1){om=om-4;} //avoid all k's hit RAS")
+        PrintLine(2, "          " & levl(srce) & "PROJ[1][(pm*" & gs(srce) / 4 & ")+n2]=om; //offset")
         PrintLine(2, "          for(j=2;j<32;j++){ //init AOM itsOuts to zero/rnd blank")
         PrintLine(2, "          if(gui[251]==0)")
         PrintLine(2, "          {")
-        PrintLine(2, "loopaomproj" & CStr(srce) & ":")
+        PrintLine(2, "loopaomproj" & srce & ":")
         PrintLine(2, "            k=rand()/128; //32767/128=255max; //pseudornd OK for now")
-        PrintLine(2, "            if(((k*" & CStr(gs(trgt)) & ")+om)%rasm==rasm-1){goto loopaomproj" & CStr(srce) & ";} //AOM no hit RAS Ns")
+        PrintLine(2, "            if(((k*" & gs(trgt) & ")+om)%rasm==rasm-1){goto loopaomproj" & srce & ";} //AOM no hit RAS Ns")
         PrintLine(2, "            for(m=2;m<j;m++) //no duplicate hits")
-        PrintLine(2, "              {if(" & levl(srce) & "PROJ[m][(pm*" & CStr(gs(srce) / 4) & ")+n2]==k){goto loopaomproj" & CStr(srce) & ";}}")
+        PrintLine(2, "              {if(" & levl(srce) & "PROJ[m][(pm*" & gs(srce) / 4 & ")+n2]==k){goto loopaomproj" & srce & ";}}")
         PrintLine(2, "          }")
         PrintLine(2, "          else")
         PrintLine(2, "          {")
         PrintLine(2, "              k=pm; //zero init option selected for AOM else (self=zero)")
         PrintLine(2, "          }")
-        PrintLine(2, "            " & levl(srce) & "PROJ[j][(pm*" & CStr(gs(srce) / 4) & ")+n2]=k; //OK rnd/zero AOM")
+        PrintLine(2, "            " & levl(srce) & "PROJ[j][(pm*" & gs(srce) / 4 & ")+n2]=k; //OK rnd/zero AOM")
         PrintLine(2, "    }   }                  }")
         PrintLine(2)
         PrintLine(2)

@@ -52,22 +52,22 @@ Partial Public Class braintyper
         PrintLine(2, "")
         For trgt = 0 To 8
             ' extern "C" keeps the exported names free of C++ name mangling.
-            PrintLine(2, "extern ""C"" pascal __declspec(dllexport) long memassay" & CStr(trgt) & "(long *gui, long *ac)")
+            PrintLine(2, "extern ""C"" pascal __declspec(dllexport) long memassay" & trgt & "(long *gui, long *ac)")
             PrintLine(2, "{levi=0;n=0;")
             PrintLine(2, "")
             For srce = 0 To 8
                 ' Starting at 3 with step 4 visits only the last neuron of each group of four.
                 ' i=3,7,11 gives n3=0,1,2, so the AOM array is indexed at a quarter of i.
-                PrintLine(2, "    for(i=3;i<" & CStr(b(srce)) & ";i=i+4){ //n3s do this")
+                PrintLine(2, "    for(i=3;i<" & b(srce) & ";i=i+4){ //n3s do this")
                 ' pm is an unsigned char in the C code, so only the low 8 bits of the quotient are
                 ' compared.
-                PrintLine(2, "    pm=i/" & CStr(gs(srce)) & "; //zero-self position MSB")
+                PrintLine(2, "    pm=i/" & gs(srce) & "; //zero-self position MSB")
                 PrintLine(2, "    n3=i/4; //AOM index... 1/4 density... 1/4 array size of AOL (all ns do)")
                 PrintLine(2, "    ac[n]=0;ac[n+1]=i+levi; //init graphics indicator & set address")
                 PrintLine(2, "    for(j=2;j<gui[182];j++) { //check the OutList")
                 ' The two level names are pasted together to form the array name, so every srce
                 ' and trgt pair must name an array that exists in the C build.
-                PrintLine(2, "    if(" & CStr(levl(srce)) & CStr(levl(trgt)) & "[j][n3]==pm){")
+                PrintLine(2, "    if(" & levl(srce) & levl(trgt) & "[j][n3]==pm){")
                 PrintLine(2, "    ac[n]++;               }} //change in memory from zero init")
                 ' In the generated C this is integer division, so gui[182] must be above 2. With
                 ' gui[182]=32 there are 30 slots, the step is 255/30=8, and a full count shows as
@@ -82,7 +82,7 @@ Partial Public Class braintyper
                 ' reads levi after it.
                 If (srce < 8) Then
                     PrintLine(2, "")
-                    PrintLine(2, "    levi=levi+" & CStr(b(srce)) & "; //advance to next level, for setting graphics addresses")
+                    PrintLine(2, "    levi=levi+" & b(srce) & "; //advance to next level, for setting graphics addresses")
                     PrintLine(2, "")
                 End If
             Next srce
@@ -109,13 +109,13 @@ Partial Public Class braintyper
                 ' the loop when it equals 65536.
                 PrintLine(2, "    p=128; //zero-self position LSB")
             End If
-            PrintLine(2, "    for(i=0;i<" & CStr(b(srce)) & ";i++)  { //all ns do this")
+            PrintLine(2, "    for(i=0;i<" & b(srce) & ";i++)  { //all ns do this")
             If (b(srce) = 65536) Then
                 PrintLine(2, "    p=i%256; //zero-self position LSB")
             End If
             PrintLine(2, "    ac[n]=0;ac[n+1]=i+levi; //init graphics indicator & set address")
             PrintLine(2, "    for(j=9;j<32;j++) { //check the OutList")
-            PrintLine(2, "    if(" & CStr(levl(srce)) & "[j][i]==p){")
+            PrintLine(2, "    if(" & levl(srce) & "[j][i]==p){")
             PrintLine(2, "    ac[n]++;         }} //change in memory from zero init")
             ' Slots 9 to 31 are 23 entries, so the highest count gives 23*11=253, which still fits
             ' in a byte.
@@ -129,7 +129,7 @@ Partial Public Class braintyper
             PrintLine(2, "    if(i%4==3){n=n+300;} }")
             If (srce < 8) Then
                 PrintLine(2, "")
-                PrintLine(2, "    levi=levi+" & CStr(b(srce)) & "; //advance to next level, for setting graphics addresses")
+                PrintLine(2, "    levi=levi+" & b(srce) & "; //advance to next level, for setting graphics addresses")
                 PrintLine(2, "")
             End If
         Next srce
@@ -151,61 +151,61 @@ Partial Public Class braintyper
             ' The level whose IOFB array is read is always two below the source level.
             trgt = srce - 2
             ' Starting at 0 with step 4 visits only the first neuron of each group of four.
-            PrintLine(2, "    for(i=0;i<" & CStr(b(srce)) & ";i=i+4){ //n0s do this")
-            PrintLine(2, "    pm=i/" & CStr(gs(srce)) & "; //zero-self position MSB")
+            PrintLine(2, "    for(i=0;i<" & b(srce) & ";i=i+4){ //n0s do this")
+            PrintLine(2, "    pm=i/" & gs(srce) & "; //zero-self position MSB")
             PrintLine(2, "    n0=i/4; //AOM index... 1/4 density... 1/4 array size of AOL (all ns do)")
             PrintLine(2, "    ac[n]=0;ac[n+1]=i+levi; //init graphics indicator & set address")
             PrintLine(2, "    for(j=2;j<gui[182];j++) { //check the OutList")
-            PrintLine(2, "    if(IOFB" & CStr(levl(trgt)) & "[j][n0]==pm){")
+            PrintLine(2, "    if(IOFB" & levl(trgt) & "[j][n0]==pm){")
             PrintLine(2, "    ac[n]++;               }} //change in memory from zero init")
             PrintLine(2, "    ac[n]=ac[n]*(255/(gui[182]-2)); //AOM color step")
             PrintLine(2, "    if(ac[n]==0){ac[n]=1;} //0 flags end-of-data")
             PrintLine(2, "    n=n+60;              } //graphics advance")
             PrintLine(2, "")
-            PrintLine(2, "    levi=levi+" & CStr(b(srce)) & "; //advance to next level, for setting graphics addresses")
+            PrintLine(2, "    levi=levi+" & b(srce) & "; //advance to next level, for setting graphics addresses")
             PrintLine(2, "")
         Next srce
         ' These three blocks run in the order 20, 21, 19, and levi grows in that order. Moving one
         ' changes the addresses written for the blocks after it.
         srce = 20 'OclR-Mid 20 --> N0L-Mid 18
         trgt = srce - 2
-        PrintLine(2, "    for(i=0;i<" & CStr(b(srce)) & ";i=i+4){ //n0s do this")
-        PrintLine(2, "    pm=i/" & CStr(gs(srce)) & "; //zero-self position MSB")
+        PrintLine(2, "    for(i=0;i<" & b(srce) & ";i=i+4){ //n0s do this")
+        PrintLine(2, "    pm=i/" & gs(srce) & "; //zero-self position MSB")
         PrintLine(2, "    n0=i/4; //AOM index... 1/4 density... 1/4 array size of AOL (all ns do)")
         PrintLine(2, "    ac[n]=0;ac[n+1]=i+levi; //init graphics indicator & set address")
         PrintLine(2, "    for(j=2;j<gui[182];j++) { //check the OutList")
-        PrintLine(2, "    if(IOFB" & CStr(levl(trgt)) & "[j][n0]==pm){")
+        PrintLine(2, "    if(IOFB" & levl(trgt) & "[j][n0]==pm){")
         PrintLine(2, "    ac[n]++;               }} //change in memory from zero init")
         PrintLine(2, "    ac[n]=ac[n]*(255/(gui[182]-2)); //AOM color step")
         PrintLine(2, "    if(ac[n]==0){ac[n]=1;} //0 flags end-of-data")
         PrintLine(2, "    n=n+60;              } //graphics advance")
         PrintLine(2, "")
-        PrintLine(2, "    levi=levi+" & CStr(b(srce)) & "; //advance to next level, for setting graphics addresses")
+        PrintLine(2, "    levi=levi+" & b(srce) & "; //advance to next level, for setting graphics addresses")
         PrintLine(2, "")
         srce = 21 'MtrL-Mid 21 --> N0L-Rt 19
         trgt = srce - 2
-        PrintLine(2, "    for(i=0;i<" & CStr(b(srce)) & ";i=i+4){ //n0s do this")
-        PrintLine(2, "    pm=i/" & CStr(gs(srce)) & "; //zero-self position MSB")
+        PrintLine(2, "    for(i=0;i<" & b(srce) & ";i=i+4){ //n0s do this")
+        PrintLine(2, "    pm=i/" & gs(srce) & "; //zero-self position MSB")
         PrintLine(2, "    n0=i/4; //AOM index... 1/4 density... 1/4 array size of AOL (all ns do)")
         PrintLine(2, "    ac[n]=0;ac[n+1]=i+levi; //init graphics indicator & set address")
         PrintLine(2, "    for(j=2;j<gui[182];j++) { //check the OutList")
-        PrintLine(2, "    if(IOFB" & CStr(levl(trgt)) & "[j][n0]==pm){")
+        PrintLine(2, "    if(IOFB" & levl(trgt) & "[j][n0]==pm){")
         PrintLine(2, "    ac[n]++;               }} //change in memory from zero init")
         PrintLine(2, "    ac[n]=ac[n]*(255/(gui[182]-2)); //AOM color step")
         PrintLine(2, "    if(ac[n]==0){ac[n]=1;} //0 flags end-of-data")
         PrintLine(2, "    n=n+60;              } //graphics advance")
         PrintLine(2, "")
-        PrintLine(2, "    levi=levi+" & CStr(b(srce)) & "; //advance to next level, for setting graphics addresses")
+        PrintLine(2, "    levi=levi+" & b(srce) & "; //advance to next level, for setting graphics addresses")
         PrintLine(2, "")
         ' The last block leaves levi unchanged since the function ends after it.
         srce = 19 'SnsR-Mid 19 --> N0L-Mid 17
         trgt = srce - 2
-        PrintLine(2, "    for(i=0;i<" & CStr(b(srce)) & ";i=i+4){ //n0s do this")
-        PrintLine(2, "    pm=i/" & CStr(gs(srce)) & "; //zero-self position MSB")
+        PrintLine(2, "    for(i=0;i<" & b(srce) & ";i=i+4){ //n0s do this")
+        PrintLine(2, "    pm=i/" & gs(srce) & "; //zero-self position MSB")
         PrintLine(2, "    n0=i/4; //AOM index... 1/4 density... 1/4 array size of AOL (all ns do)")
         PrintLine(2, "    ac[n]=0;ac[n+1]=i+levi; //init graphics indicator & set address")
         PrintLine(2, "    for(j=2;j<gui[182];j++) { //check the OutList")
-        PrintLine(2, "    if(IOFB" & CStr(levl(trgt)) & "[j][n0]==pm){")
+        PrintLine(2, "    if(IOFB" & levl(trgt) & "[j][n0]==pm){")
         PrintLine(2, "    ac[n]++;               }} //change in memory from zero init")
         PrintLine(2, "    ac[n]=ac[n]*(255/(gui[182]-2)); //AOM color step")
         PrintLine(2, "    if(ac[n]==0){ac[n]=1;} //0 flags end-of-data")
@@ -230,55 +230,55 @@ Partial Public Class braintyper
         For srce = 16 To 18 'OclR-All 16-18
             ' Starting at 2 with step 4 visits only the third neuron of each group, indexed as
             ' n2=i/4.
-            PrintLine(2, "    for(i=2;i<" & CStr(b(srce)) & ";i=i+4){ //n2s do this")
-            PrintLine(2, "    pm=i/" & CStr(gs(srce)) & "; //zero-self position MSB")
+            PrintLine(2, "    for(i=2;i<" & b(srce) & ";i=i+4){ //n2s do this")
+            PrintLine(2, "    pm=i/" & gs(srce) & "; //zero-self position MSB")
             PrintLine(2, "    n2=i/4; //AOM index... 1/4 density... 1/4 array size of AOL (all ns do)")
             PrintLine(2, "    ac[n]=0;ac[n+1]=i+levi; //init graphics indicator & set address")
             PrintLine(2, "    for(j=2;j<gui[182];j++) { //check the OutList")
-            PrintLine(2, "    if(" & CStr(levl(srce)) & "PROJ[j][n2]==pm){")
+            PrintLine(2, "    if(" & levl(srce) & "PROJ[j][n2]==pm){")
             PrintLine(2, "    ac[n]++;               }} //change in memory from zero init")
             PrintLine(2, "    ac[n]=ac[n]*(255/(gui[182]-2)); //AOM color step")
             PrintLine(2, "    if(ac[n]==0){ac[n]=1;} //0 flags end-of-data")
             PrintLine(2, "    n=n+60;               } //graphics advance")
             PrintLine(2, "")
-            PrintLine(2, "    levi=levi+" & CStr(b(srce)) & "; //advance to next level, for setting graphics addresses")
+            PrintLine(2, "    levi=levi+" & b(srce) & "; //advance to next level, for setting graphics addresses")
             PrintLine(2, "")
         Next srce
         srce = 20 'OclR-Mid 20
-        PrintLine(2, "    for(i=2;i<" & CStr(b(srce)) & ";i=i+4){ //n2s do this")
-        PrintLine(2, "    pm=i/" & CStr(gs(srce)) & "; //zero-self position MSB")
+        PrintLine(2, "    for(i=2;i<" & b(srce) & ";i=i+4){ //n2s do this")
+        PrintLine(2, "    pm=i/" & gs(srce) & "; //zero-self position MSB")
         PrintLine(2, "    n2=i/4; //AOM index... 1/4 density... 1/4 array size of AOL (all ns do)")
         PrintLine(2, "    ac[n]=0;ac[n+1]=i+levi; //init graphics indicator & set address")
         PrintLine(2, "    for(j=2;j<gui[182];j++) { //check the OutList")
-        PrintLine(2, "    if(" & CStr(levl(srce)) & "PROJ[j][n2]==pm){")
+        PrintLine(2, "    if(" & levl(srce) & "PROJ[j][n2]==pm){")
         PrintLine(2, "    ac[n]++;               }} //change in memory from zero init")
         PrintLine(2, "    ac[n]=ac[n]*(255/(gui[182]-2)); //AOM color step")
         PrintLine(2, "    if(ac[n]==0){ac[n]=1;} //0 flags end-of-data")
         PrintLine(2, "    n=n+60;               } //graphics advance")
         PrintLine(2, "")
-        PrintLine(2, "    levi=levi+" & CStr(b(srce)) & "; //advance to next level, for setting graphics addresses")
+        PrintLine(2, "    levi=levi+" & b(srce) & "; //advance to next level, for setting graphics addresses")
         PrintLine(2, "")
         srce = 21 'MtrL-Mid 21
-        PrintLine(2, "    for(i=2;i<" & CStr(b(srce)) & ";i=i+4){ //n2s do this")
-        PrintLine(2, "    pm=i/" & CStr(gs(srce)) & "; //zero-self position MSB")
+        PrintLine(2, "    for(i=2;i<" & b(srce) & ";i=i+4){ //n2s do this")
+        PrintLine(2, "    pm=i/" & gs(srce) & "; //zero-self position MSB")
         PrintLine(2, "    n2=i/4; //AOM index... 1/4 density... 1/4 array size of AOL (all ns do)")
         PrintLine(2, "    ac[n]=0;ac[n+1]=i+levi; //init graphics indicator & set address")
         PrintLine(2, "    for(j=2;j<gui[182];j++) { //check the OutList")
-        PrintLine(2, "    if(" & CStr(levl(srce)) & "PROJ[j][n2]==pm){")
+        PrintLine(2, "    if(" & levl(srce) & "PROJ[j][n2]==pm){")
         PrintLine(2, "    ac[n]++;               }} //change in memory from zero init")
         PrintLine(2, "    ac[n]=ac[n]*(255/(gui[182]-2)); //AOM color step")
         PrintLine(2, "    if(ac[n]==0){ac[n]=1;} //0 flags end-of-data")
         PrintLine(2, "    n=n+60;               } //graphics advance")
         PrintLine(2, "")
-        PrintLine(2, "    levi=levi+" & CStr(b(srce)) & "; //advance to next level, for setting graphics addresses")
+        PrintLine(2, "    levi=levi+" & b(srce) & "; //advance to next level, for setting graphics addresses")
         PrintLine(2, "")
         srce = 19 'SnsR-Mid 19
-        PrintLine(2, "    for(i=2;i<" & CStr(b(srce)) & ";i=i+4){ //n2s do this")
-        PrintLine(2, "    pm=i/" & CStr(gs(srce)) & "; //zero-self position MSB")
+        PrintLine(2, "    for(i=2;i<" & b(srce) & ";i=i+4){ //n2s do this")
+        PrintLine(2, "    pm=i/" & gs(srce) & "; //zero-self position MSB")
         PrintLine(2, "    n2=i/4; //AOM index... 1/4 density... 1/4 array size of AOL (all ns do)")
         PrintLine(2, "    ac[n]=0;ac[n+1]=i+levi; //init graphics indicator & set address")
         PrintLine(2, "    for(j=2;j<gui[182];j++) { //check the OutList")
-        PrintLine(2, "    if(" & CStr(levl(srce)) & "PROJ[j][n2]==pm){")
+        PrintLine(2, "    if(" & levl(srce) & "PROJ[j][n2]==pm){")
         PrintLine(2, "    ac[n]++;               }} //change in memory from zero init")
         PrintLine(2, "    ac[n]=ac[n]*(255/(gui[182]-2)); //AOM color step")
         PrintLine(2, "    if(ac[n]==0){ac[n]=1;} //0 flags end-of-data")

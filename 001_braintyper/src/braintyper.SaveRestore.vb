@@ -5,7 +5,7 @@ Partial Public Class braintyper
 	''' </summary>
 	Public Sub autosavtyp()
 		' File 2 must already be open, and a gives the column count.
-		PrintLine(2, "    for(i=0;i<" & CStr(a) & ";i++)")
+		PrintLine(2, "    for(i=0;i<" & a & ";i++)")
 		PrintLine(2, "    {")
 		PrintLine(2, "        for(j=0;j<32;j++)")
 		PrintLine(2, "        {")
@@ -16,7 +16,7 @@ Partial Public Class braintyper
 		PrintLine(2)
 	End Sub
 	Public Sub restortyp()
-		PrintLine(2, "    for(i=0;i<" & CStr(a) & ";i++)")
+		PrintLine(2, "    for(i=0;i<" & a & ";i++)")
 		PrintLine(2, "    {")
 		PrintLine(2, "        for(j=0;j<32;j++)")
 		PrintLine(2, "        {")
