@@ -106,25 +106,25 @@ Partial Public Class braintyper
     ''' time.
     ''' </summary>
     Private Sub aomfire(ByVal tbl As String)
-        Dim qb() As Long = {0, 49152, 16384, 32768}
+        Dim quarterStart() As Long = {0, 49152, 16384, 32768}
         Dim nn As String = "(i+" & i & ")"
         Dim col As String = "n" & i Mod 4
-        Dim tlv As String = levl(trgt)
-        Dim tix As String = "ioaomi"
-        Dim tb As String = ""
-        Dim th As Integer = trgt Mod 10
-        If trgt > 17 Then tlv = "ASSC" : tix = "asaomi" : tb = qb(trgt - 18) & "+" : th = 8
+        Dim targetLevel As String = levl(trgt)
+        Dim targetIndex As String = "ioaomi"
+        Dim targetStart As String = ""
+        Dim hitIndex As Integer = trgt Mod 10
+        If trgt > 17 Then targetLevel = "ASSC" : targetIndex = "asaomi" : targetStart = quarterStart(trgt - 18) & "+" : hitIndex = 8
         If srce2 > 17 Then
-            PrintLine(2, "        if(" & nn & ">=" & qb(srce2 - 18) & " && " & nn & "<" & qb(srce2 - 18) + 16384 & "){", TAB(75), "//" & levl(srce2))
-            nn = "(" & nn & "-" & qb(srce2 - 18) & ")"
+            PrintLine(2, "        if(" & nn & ">=" & quarterStart(srce2 - 18) & " && " & nn & "<" & quarterStart(srce2 - 18) + 16384 & "){", TAB(75), "//" & levl(srce2))
+            nn = "(" & nn & "-" & quarterStart(srce2 - 18) & ")"
         End If
         PrintLine(2, "        " & col & "=" & nn & "/4; pm=" & nn & "/" & gs(srce2) & "; om=" & tbl & "[1][" & col & "];", TAB(75), "//AOM " & tbl)
         PrintLine(2, "        for(j=2;j<g182;j++)")
         PrintLine(2, "        {")
         PrintLine(2, "            k=" & tbl & "[j][" & col & "];")
-        PrintLine(2, "            if(k!=pm){" & tix & "=" & tb & "(k*" & gs(trgt) & ")+om;", TAB(46), "//k==pm is the empty value")
-        PrintLine(2, "            if(" & tlv & "[0][" & tix & "]+hit[" & th & "]<256){" & tlv & "[0][" & tix & "]=" & tlv & "[0][" & tix & "]+hit[" & th & "];}")
-        PrintLine(2, "            else{" & tlv & "[0][" & tix & "]=255;} }")
+        PrintLine(2, "            if(k!=pm){" & targetIndex & "=" & targetStart & "(k*" & gs(trgt) & ")+om;", TAB(46), "//k==pm is the empty value")
+        PrintLine(2, "            if(" & targetLevel & "[0][" & targetIndex & "]+hit[" & hitIndex & "]<256){" & targetLevel & "[0][" & targetIndex & "]=" & targetLevel & "[0][" & targetIndex & "]+hit[" & hitIndex & "];}")
+        PrintLine(2, "            else{" & targetLevel & "[0][" & targetIndex & "]=255;} }")
         PrintLine(2, "        }")
         If srce2 > 17 Then PrintLine(2, "        }")
     End Sub
