@@ -24,7 +24,7 @@ namespace ACnet
 		static public short dft_n;
 		static public short updt2byte;
 		/// <summary>
-		/// Sized 513 for indices 0 to 512, twice the 257 used by er, vc and er_sav.
+		/// Sized 513 for indices 0 to 512.
 		/// </summary>
 		static public int[] gui = new int[513];
 		static public short[] er = new short[257];
